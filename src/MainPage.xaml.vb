@@ -70,7 +70,9 @@ Public NotInheritable Class MainPage
         myFile = Await openPicker.PickSingleFileAsync()
 
         If Not myFile Is Nothing Then
-            myBmp.SetSource(Await myFile.OpenReadAsync())
+            Using stream = Await myFile.OpenReadAsync()
+                myBmp.SetSource(stream)
+            End Using
             Image1.Source = myBmp
         End If
 
@@ -84,7 +86,9 @@ Public NotInheritable Class MainPage
 
         Dim myBitmap As New WriteableBitmap(Ellipse1.Width, Ellipse1.Height)
 
-        myEllipse = Await myBitmap.FromStream(Await myFile.OpenReadAsync())
+        Using stream = Await myFile.OpenReadAsync()
+            myEllipse = Await myBitmap.FromStream(stream)
+        End Using
 
         myColor = Colors.Black
         Dim myColorT As Color = Colors.Transparent
@@ -102,7 +106,7 @@ Public NotInheritable Class MainPage
 
         myCrop2.DrawEllipse(0, 0, Ellipse1.Width, Ellipse1.Height, myColor)
 
-        myCrop2.FillEllipseCentered(Ellipse1.Margin.Left, Ellipse1.Margin.Top, Ellipse1.Width * 2, Ellipse1.Height * 2, myColor)
+        myCrop2.FillEllipseCentered(Ellipse1.Width / 2, Ellipse1.Height / 2, Ellipse1.Width * 2, Ellipse1.Height * 2, myColor)
 
         myCrop2.FillEllipse(0, 0, myCrop.PixelWidth, myCrop.PixelHeight, myColorT)
 

@@ -18,7 +18,7 @@ Namespace Global.Windows.UI
 
     Public NotInheritable Class Colors
         Public Shared ReadOnly Black As New Color With {.A = 255}
-        Public Shared ReadOnly Transparent As New Color With {.R = 255, .G = 255, .B = 255}
+        Public Shared ReadOnly Transparent As New Color
     End Class
 End Namespace
 

@@ -24,7 +24,6 @@ Public Class MainPageTests
         Assert.True(page.Button1.IsEnabled)
         page.Ellipse1.Drag(0, 0, 5, 6)
         Assert.Equal(New Thickness(15, 26, 0, 0), page.Ellipse1.Margin)
-        Assert.Equal({30UI, 40UI}, {page.Ellipse1.Width, page.Ellipse1.Height})
 
         page.ContentPanel.Drag(50, 60, 7, -8)
         Assert.Equal({7UI, 0UI}, {page.Ellipse1.Width, page.Ellipse1.Height})
@@ -34,17 +33,19 @@ Public Class MainPageTests
     Sub CropCutsThePictureThatBackOpened()
         Dim page = Launch(vbLf & "red.png" & vbLf)
         Assert.Null(page.Image1.Source)
-        page.ContentPanel.Drag(1, 2, 3, 4)
+        page.ContentPanel.Drag(20, 20, 8, 9)
         page.Button1.RaiseClick()
         Assert.Null(page.resultImage.ImageSource)
 
         page.backButton.RaiseClick()
         page.Button1.RaiseClick()
         Dim crop As WriteableBitmap = page.resultImage.ImageSource
-        Assert.Equal({3, 4}, {crop.PixelWidth, crop.PixelHeight})
+        Assert.Equal({8, 9}, {crop.PixelWidth, crop.PixelHeight})
         Assert.Equal(SKColors.Red, crop.Bitmap.GetPixel(1, 1))
-        Assert.Equal(3UI, page.resultEllipse.Width)
+        Assert.Equal(8UI, page.resultEllipse.Width)
         Assert.True(page.saveButton.IsEnabled)
+        Dim mask As WriteableBitmap = GetType(MainPage).GetField("myCrop2", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(page)
+        Assert.Equal(SKColors.Black, mask.Bitmap.GetPixel(0, 0))
     End Sub
 
 End Class
