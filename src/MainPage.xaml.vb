@@ -91,7 +91,6 @@ Public NotInheritable Class MainPage
         End Using
 
         myColor = Colors.Black
-        Dim myColorT As Color = Colors.Transparent
 
         ' Image1 is drawn unstretched at the panel's top-left, so the ellipse's margin and size
         ' are used directly as pixel coordinates in the picture.
@@ -108,7 +107,7 @@ Public NotInheritable Class MainPage
 
         myCrop2.FillEllipseCentered(Ellipse1.Width / 2, Ellipse1.Height / 2, Ellipse1.Width * 2, Ellipse1.Height * 2, myColor)
 
-        myCrop2.FillEllipse(0, 0, myCrop.PixelWidth, myCrop.PixelHeight, myColorT)
+        myCrop2.FillEllipse(0, 0, myCrop.PixelWidth, myCrop.PixelHeight, Colors.Transparent)
 
         saveButton.IsEnabled = True
 
