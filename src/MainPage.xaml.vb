@@ -11,7 +11,7 @@ Public NotInheritable Class MainPage
 
     Dim myBmp As New BitmapImage
     Private myFile As Windows.Storage.StorageFile
-    Private myEllipse, myCrop, myCrop2 As WriteableBitmap
+    Private myPicture, myCrop, myCrop2 As WriteableBitmap
 
     Dim myColor As Color
 
@@ -87,15 +87,15 @@ Public NotInheritable Class MainPage
         Dim myBitmap As New WriteableBitmap(Ellipse1.Width, Ellipse1.Height)
 
         Using stream = Await myFile.OpenReadAsync()
-            myEllipse = Await myBitmap.FromStream(stream)
+            myPicture = Await myBitmap.FromStream(stream)
         End Using
 
         myColor = Colors.Black
 
         ' Image1 is drawn unstretched at the panel's top-left, so the ellipse's margin and size
         ' are used directly as pixel coordinates in the picture.
-        myCrop = myEllipse.Crop(Ellipse1.Margin.Left, Ellipse1.Margin.Top, Ellipse1.Width, Ellipse1.Height)
-        myCrop2 = myEllipse.Crop(Ellipse1.Margin.Left, Ellipse1.Margin.Top, Ellipse1.Width, Ellipse1.Height)
+        myCrop = myPicture.Crop(Ellipse1.Margin.Left, Ellipse1.Margin.Top, Ellipse1.Width, Ellipse1.Height)
+        myCrop2 = myPicture.Crop(Ellipse1.Margin.Left, Ellipse1.Margin.Top, Ellipse1.Width, Ellipse1.Height)
 
         resultEllipse.Width = Ellipse1.Width
         resultEllipse.Height = Ellipse1.Height
